@@ -21,12 +21,12 @@ Public Class Form1
         Return wRGB565
     End Function
     ''' <summary>
-    ''' Points on a grid line (a multiple of 6) or on the border return 0 and leave inpoint
-    ''' unchanged. For example, x=13 gives column 2, while x=12 is rejected.
+    ''' Points on a grid line (a multiple of 6), on the border or outside the grid (BGImage) return
+    ''' 0 and leave inpoint unchanged. For example, x=13 gives column 2, while x=12 is rejected.
     ''' </summary>
     Private Function checkpoint(ByVal x As Integer, ByVal y As Integer, ByRef inpoint As Point) As Integer
-        If x <= 0 Or x >= PictureBox3.Width - 1 Then Return 0
-        If y <= 0 Or y >= PictureBox3.Height - 1 Then Return 0
+        If x <= 0 Or x >= BGImage.Width - 1 Then Return 0
+        If y <= 0 Or y >= BGImage.Height - 1 Then Return 0
         If x Mod 6 = 0 Then Return 0
         If y Mod 6 = 0 Then Return 0
         inpoint.X = x \ 6
@@ -81,6 +81,23 @@ Public Class Form1
                 End If
             Next
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Draws BGImage in the background colour with a grid line at every multiple of 6 px, and
+    ''' shows it in the drawing area.
+    ''' </summary>
+    Private Sub makbgpic()
+        Using g As Graphics = Graphics.FromImage(BGImage)
+            g.Clear(PictureBox1.BackColor)
+            For i = 0 To 160
+                g.FillRectangle(Brushes.Gray, i * 6, 0, 1, 217)
+            Next
+            For j = 0 To 36
+                g.FillRectangle(Brushes.Gray, 0, j * 6, 961, 1)
+            Next
+        End Using
+        PictureBox3.Image = BGImage
     End Sub
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
