@@ -70,6 +70,7 @@ Public Class Form1
     End Sub
 
     Private Sub Panel1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox3.Paint
+        Dim logoBrush As New SolidBrush(PictureBox2.BackColor)
         For i = 0 To 159
             For j = 0 To 35
 
@@ -77,10 +78,11 @@ Public Class Form1
                 If Logo(i)(j) > 0 Then
                     ' The offset of 1 and the width of 5 keep the grid line at each multiple of 6
                     ' visible.
-                    e.Graphics.FillRectangle(New SolidBrush(PictureBox2.BackColor), New Rectangle(i * 6 + 1, j * 6 + 1, 5, 5))
+                    e.Graphics.FillRectangle(logoBrush, New Rectangle(i * 6 + 1, j * 6 + 1, 5, 5))
                 End If
             Next
         Next
+        logoBrush.Dispose()
     End Sub
 
     ''' <summary>
@@ -151,8 +153,11 @@ Public Class Form1
                 Using reader As BinaryReader = New BinaryReader(stream)
                     ' The file holds the background colour, the logo colour, then 5760 cell bytes
                     ' with x outer, 5768 bytes in all, the same layout Button3_Click writes. A
-                    ' shorter file throws EndOfStreamException after the colours and part of Logo
-                    ' have already been replaced.
+                    ' shorter file shows a message and changes nothing.
+                    If stream.Length < 5768 Then
+                        MsgBox("sav file should be 5768 bytes" + vbCrLf + "sav文件应为5768字节")
+                        Return
+                    End If
                     PictureBox1.BackColor = int32tocolor(reader.ReadInt32())
                     PictureBox2.BackColor = int32tocolor(reader.ReadInt32())
                     For i = 0 To 159
@@ -197,6 +202,7 @@ Public Class Form1
                 Next
                 PictureBox3.Refresh()
             End If
+            tmpImage.Dispose()
 
         End If
 
