@@ -36,7 +36,7 @@ Public Class Form1
     ''' <summary>
     ''' A press without movement raises no MouseMove, so clicks are handled here too.
     ''' </summary>
-    Private Sub Panel1_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox3.MouseClick
+    Private Sub PictureBox3_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox3.MouseClick
         Dim inpoint As New Drawing.Point(0, 0)
         If e.Button = Windows.Forms.MouseButtons.Left Then
 
@@ -52,7 +52,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub Panel1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox3.MouseMove
+    Private Sub PictureBox3_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox3.MouseMove
 
         Dim inpoint As New Drawing.Point(0, 0)
         If e.Button = Windows.Forms.MouseButtons.Left Then
@@ -69,7 +69,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub Panel1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox3.Paint
+    Private Sub PictureBox3_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox3.Paint
         Dim logoBrush As New SolidBrush(PictureBox2.BackColor)
         For i = 0 To 159
             For j = 0 To 35
