@@ -17,8 +17,7 @@ Public Class Form1
     ''' (222,255,82) gives 26, 63, 9, which is &amp;HD7E9.
     ''' </summary>
     Function ConvertRGB24ToRGB565(ByVal r As Integer, ByVal g As Integer, ByVal b As Integer) As UInt16
-        Dim wRGB565 As UInt16 = (CUShort(r * 31 \ 255) << 11) Or (CUShort(g * 63 \ 255) << 5) Or (CUShort(b * 31 \ 255))
-        Return wRGB565
+        Return (CUShort(r * 31 \ 255) << 11) Or (CUShort(g * 63 \ 255) << 5) Or (CUShort(b * 31 \ 255))
     End Function
     ''' <summary>
     ''' Points on a grid line (a multiple of 6), on the border or outside the grid (BGImage) return
@@ -131,25 +130,19 @@ Public Class Form1
     ''' becomes &amp;H00DEFF52.
     ''' </summary>
     Function colortoint32(ByVal co As Color) As UInt32
-        Dim dat As UInt32
-        dat = 0
-        dat = co.R
+        Dim dat As UInt32 = co.R
         dat = (dat << 8) + co.G
         dat = (dat << 8) + co.B
         Return dat
     End Function
     Function int32tocolor(ByVal dat As UInt32) As Color
-        Dim co As Color
-        co = Color.FromArgb((dat >> 16) And &HFF, (dat >> 8) And &HFF, (dat >> 0) And &HFF)
-        Return co
+        Return Color.FromArgb((dat >> 16) And &HFF, (dat >> 8) And &HFF, dat And &HFF)
     End Function
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Opd1.Filter = "SAV file|*.sav"
         Opd1.FileName = ""
         If Opd1.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Dim FileName As String
-            FileName = Opd1.FileName
-            Using stream As FileStream = New FileStream(FileName, FileMode.Open, FileAccess.Read)
+            Using stream As FileStream = New FileStream(Opd1.FileName, FileMode.Open, FileAccess.Read)
                 Using reader As BinaryReader = New BinaryReader(stream)
                     ' The file holds the background colour, the logo colour, then 5760 cell bytes
                     ' with x outer, 5768 bytes in all, the same layout Button3_Click writes. A
@@ -179,9 +172,7 @@ Public Class Form1
         Opd1.Filter = "bmp file|*.bmp|png file|*.png|jpg file|*.jpg"
         Opd1.FileName = ""
         If Opd1.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Dim FileName As String
-            FileName = Opd1.FileName
-            Dim tmpImage As Bitmap = Bitmap.FromFile(FileName)
+            Dim tmpImage As Bitmap = Bitmap.FromFile(Opd1.FileName)
             Dim temppixel As Color
             If tmpImage.Width <> 160 Or tmpImage.Height <> 36 Then
                 MsgBox("picture size should be 160 x 36,only black and white" + vbCrLf + "图片尺寸应为160x36，且只有黑白二色")
@@ -227,10 +218,8 @@ Public Class Form1
         Sad1.Filter = "SAV file|*.sav"
         Sad1.FileName = ""
         If Sad1.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Dim FileName As String
-            FileName = Sad1.FileName
 
-            Using stream As FileStream = New FileStream(FileName, FileMode.Create, FileAccess.Write)
+            Using stream As FileStream = New FileStream(Sad1.FileName, FileMode.Create, FileAccess.Write)
                 Using writer As BinaryWriter = New BinaryWriter(stream)
 
 
@@ -256,15 +245,11 @@ Public Class Form1
         Dim BasicBufN As Integer
         Dim bglowcolor As UInt16
         Dim bghighcolor As UInt16
-        Dim sTmpFileName As String
-        Dim NextLine As Integer
         Dim Logoblockoffset As UInt64
         Dim padcnt As Integer
         Dim rowcheng As Integer
 
-        NextLine = CInt(Startline \ &H20)
-
-        Logoblockoffset = CInt(Startline * 16 + Devi - 1)
+        Logoblockoffset = Startline * 16 + Devi - 1
         padcnt = (16 - (Devi - 1)) + (17 - Startline Mod &H20) * 16
 
         bglowcolor = ConvertRGB24ToRGB565(PictureBox1.BackColor.R, PictureBox1.BackColor.G, PictureBox1.BackColor.B)
@@ -294,10 +279,7 @@ Public Class Form1
         Sad1.FileName = ""
         If Sad1.ShowDialog = Windows.Forms.DialogResult.OK Then
 
-
-            sTmpFileName = Sad1.FileName
-
-            Using stream As FileStream = New FileStream(sTmpFileName, FileMode.Create, FileAccess.Write)
+            Using stream As FileStream = New FileStream(Sad1.FileName, FileMode.Create, FileAccess.Write)
                 Using writer As BinaryWriter = New BinaryWriter(stream)
                     'Write base
                     writer.Write(My.Resources.RP2040_GB, 0, Logoblockoffset)
@@ -316,7 +298,7 @@ Public Class Form1
                     Do While (7521 - BasicBufN) >= 128
                         writer.Write(My.Resources.RP2040_GB, Logoblockoffset, 32)
                         Logoblockoffset = Logoblockoffset + 32
-                        For i As Double = 0 To 127
+                        For i = 0 To 127
                             writer.Write(BasicBuf(BasicBufN))
                             BasicBufN = BasicBufN + 1
                         Next
