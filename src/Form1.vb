@@ -247,7 +247,7 @@ Public Class Form1
         Dim bghighcolor As UInt16
         Dim Logoblockoffset As UInt64
         Dim padcnt As Integer
-        Dim rowcheng As Integer
+        Dim lastblockstart As Integer
 
         Logoblockoffset = Startline * 16 + Devi - 1
         padcnt = (16 - (Devi - 1)) + (17 - Startline Mod &H20) * 16
@@ -311,19 +311,19 @@ Public Class Form1
                     ' remaining 190 payload bytes and 224 trailing bytes, 414 in all, are then
                     ' copied through.
                     If 7521 - BasicBufN > 0 Then
-                        rowcheng = BasicBufN
+                        lastblockstart = BasicBufN
                         writer.Write(My.Resources.RP2040_GB, Logoblockoffset, 32)
                         Logoblockoffset = Logoblockoffset + 32
-                        For i = 0 To 7521 - rowcheng - 1
+                        For i = 0 To 7521 - lastblockstart - 1
                             writer.Write(BasicBuf(BasicBufN))
                             BasicBufN = BasicBufN + 1
                         Next
-                        Logoblockoffset = Logoblockoffset + ((7521 - rowcheng) * 2)
-                        Dim puaddatnum As UInt32
+                        Logoblockoffset = Logoblockoffset + ((7521 - lastblockstart) * 2)
+                        Dim remaincnt As UInt32
 
-                        puaddatnum = 256 - ((7521 - rowcheng) * 2) + 224
-                        writer.Write(My.Resources.RP2040_GB, Logoblockoffset, puaddatnum)
-                        Logoblockoffset = Logoblockoffset + puaddatnum
+                        remaincnt = 256 - ((7521 - lastblockstart) * 2) + 224
+                        writer.Write(My.Resources.RP2040_GB, Logoblockoffset, remaincnt)
+                        Logoblockoffset = Logoblockoffset + remaincnt
                     End If
 
 
