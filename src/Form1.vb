@@ -95,7 +95,7 @@ Public Class Form1
                 g.FillRectangle(Brushes.Gray, i * 6, 0, 1, 217)
             Next
             For j = 0 To 36
-                g.FillRectangle(Brushes.Gray, 0, j * 6, 961, 1)
+                g.FillRectangle(Brushes.Gray, 0, j * 6, BGImage.Width, 1)
             Next
         End Using
         PictureBox3.Image = BGImage
